@@ -1,0 +1,45 @@
+using System;
+using System.Data ;
+using System.Web;
+using Solverio ;
+
+namespace BLL
+{
+	/// <summary>
+	/// Codes are inserted, updated and deleted by handing the entity directly to NDEntityCtl,
+	/// without checks in this class.
+	/// </summary>
+	public class CodeRule
+	{
+		public CodeRule()
+		{
+		}
+		public DataTable GetAllData()
+		{
+			return null ;
+		}
+        public DataSet GetAllData(long empID, int pageIndex, int pageSize)
+        {
+            return null;
+        }
+		public void Add( CodeEntity entity )
+		{
+			NDEntityCtl.Insert(entity) ;
+		}
+
+		public void Update( CodeEntity entity )
+		{
+			NDEntityCtl.Update( entity );
+		}
+	
+		public void Delete( CodeEntity entity )
+		{
+			NDEntityCtl.Delete( entity );
+		}
+
+		public void Delete( Int64 [] ids )
+		{
+
+		}
+	}
+}

@@ -1,0 +1,46 @@
+using System;
+using System.Data ;
+using System.Web;
+using Solverio ;
+
+namespace BLL
+{
+	/// <summary>
+	/// Menu functions are written by passing the entity unchanged to NDEntityCtl; no validation
+	/// happens at this layer.
+	/// </summary>
+	public class MenuFunctionRule
+	{
+		public MenuFunctionRule()
+		{
+		}
+		public DataTable GetAllData()
+		{
+			return null ;
+		}
+        public DataSet GetAllData(long empID, int pageIndex, int pageSize)
+        {
+            return null;
+        }
+		public void Add( MenuFunctionEntity entity )
+		{
+			NDEntityCtl.Insert(entity) ;
+		}
+
+		public void Update( MenuFunctionEntity entity )
+		{
+			NDEntityCtl.Update( entity );
+		}
+	
+		public void Delete( MenuFunctionEntity entity )
+		{
+			NDEntityCtl.Delete( entity );
+		}
+
+		public void Delete( Int64 [] ids )
+		{
+
+		}
+	}
+
+}

@@ -1,0 +1,46 @@
+using System;
+using System.Data ;
+using System.Web;
+using Solverio ;
+
+namespace BLL
+{
+	/// <summary>
+	/// Rights go straight to NDEntityCtl for insert, update and delete; this class adds no checks
+	/// of its own.
+	/// </summary>
+	public class RightRule
+	{
+		public RightRule()
+		{
+		}
+		public DataTable GetAllData()
+		{
+			return null ;
+		}
+        public DataSet GetAllData(long empID, int pageIndex, int pageSize)
+        {
+            return null;
+        }
+		public void Add( RightEntity entity )
+		{
+			NDEntityCtl.Insert(entity);
+		}
+
+		public void Update( RightEntity entity )
+		{
+			NDEntityCtl.Update( entity ) ;
+		}
+	
+		public void Delete( RightEntity entity )
+		{
+			NDEntityCtl.Delete( entity );
+		}
+
+		public void Delete( Int64 [] ids )
+		{
+
+		}
+	}
+
+}

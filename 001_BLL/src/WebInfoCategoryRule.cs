@@ -1,0 +1,73 @@
+using System.Web.UI.WebControls;
+using System.Data;
+using Nandasoft;
+
+namespace BLL
+{
+	/// <summary>
+	/// WebInfoCategory 业务逻辑类
+	/// </summary>
+	public class WebInfoCategoryRule
+	{
+		public WebInfoCategoryRule()
+		{
+		}
+
+
+		/// <summary>
+		/// 获取所有WebInfoCategory数据
+		/// </summary>
+		/// <returns></returns>
+		public DataTable GetAllData()
+		{
+            return null;
+		}
+
+        public DataSet GetAllData(long empID,int pageIndex,int pageSize)
+        {
+           return null;
+        }
+
+		/// <summary>
+		/// 增加
+		/// </summary>
+		/// <param name="entity"></param>
+		public void Add(WebInfoCategoryEntity entity)
+		{
+
+            // The entity goes to NDEntityCtl unchanged, with no checks here, so callers must
+            // validate it first.
+            NDEntityCtl.Insert(entity);
+
+		}
+
+		/// <summary>
+		/// 修改
+		/// </summary>
+		/// <param name="entity"></param>
+		public void Update(WebInfoCategoryEntity entity)
+		{
+
+            // Same pass-through as Add.
+            NDEntityCtl.Update(entity);
+
+		}
+
+		/// <summary>
+		/// 删除
+		/// </summary>
+		/// <param name="entity"></param>
+		public void Delete(WebInfoCategoryEntity entity)
+		{
+
+            // Same pass-through; NDEntityCtl decides which row to remove from the entity.
+            NDEntityCtl.Delete(entity);
+
+		}
+
+        public void Delete(long[] ids)
+        {
+
+        }
+    }
+	}
