@@ -2,6 +2,7 @@ using System;
 using System.Data ;
 using System.Web;
 using Solverio ;
+using Solverio.Helper;
 
 namespace BLL
 {
@@ -16,11 +17,11 @@ namespace BLL
 		}
 		public DataTable GetAllData()
 		{
-			return null ;
+			return NDDBAccess.Fill("SELECT * FROM UT_SYS_CodeDetail");
 		}
         public DataSet GetAllData(long empID, int pageIndex, int pageSize)
         {
-            return null;
+            return NDHelperWebControl.GetDataByPagerSP("SELECT * FROM UT_SYS_CodeDetail", pageIndex, pageSize, "", "");
         }
 		public void Add( CodeDetailEntity entity )
 		{
@@ -39,7 +40,12 @@ namespace BLL
 
 		public void Delete( Int64 [] ids )
 		{
-
+			foreach (long id in ids)
+			{
+				CodeDetailEntity entity = new CodeDetailEntity();
+				entity.CodeDetailID = id;
+				Delete(entity);
+			}
 		}
 	}
 

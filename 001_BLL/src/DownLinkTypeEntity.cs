@@ -1,4 +1,4 @@
-using Nandasoft;
+using Solverio;
 
 namespace BLL
 {

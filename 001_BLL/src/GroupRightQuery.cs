@@ -1,5 +1,5 @@
 using System.Data;
-using Nandasoft;
+using Solverio;
 
 namespace BLL
 {

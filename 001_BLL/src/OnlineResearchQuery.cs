@@ -1,5 +1,5 @@
 using System;
-using Nandasoft;
+using Solverio;
 using System.Data;
 
 namespace BLL

@@ -1,6 +1,7 @@
 using System.Web.UI.WebControls;
 using System.Data;
-using Nandasoft;
+using Solverio;
+using Solverio.Helper;
 
 namespace BLL
 {
@@ -20,12 +21,12 @@ namespace BLL
 		/// <returns></returns>
 		public DataTable GetAllData()
 		{
-            return null;
+            return NDDBAccess.Fill("SELECT * FROM UT_Info_WebInfoCategory WHERE IsDeleted = 0");
 		}
 
         public DataSet GetAllData(long empID,int pageIndex,int pageSize)
         {
-           return null;
+           return NDHelperWebControl.GetDataByPagerSP("SELECT * FROM UT_Info_WebInfoCategory WHERE IsDeleted = 0", pageIndex, pageSize, "", "");
         }
 
 		/// <summary>
@@ -67,7 +68,12 @@ namespace BLL
 
         public void Delete(long[] ids)
         {
-
+            foreach (long id in ids)
+            {
+                WebInfoCategoryEntity entity = new WebInfoCategoryEntity();
+                entity.InfoCategoryID = id;
+                Delete(entity);
+            }
         }
     }
 	}

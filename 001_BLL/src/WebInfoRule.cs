@@ -2,6 +2,7 @@ using System;
 using System.Data ;
 using System.Web;
 using Solverio ;
+using Solverio.Helper;
 namespace BLL
 {
 	/// <summary>
@@ -15,11 +16,11 @@ namespace BLL
 		}
 		public DataTable GetAllData()
 		{
-			return null ;
+			return NDDBAccess.Fill("SELECT * FROM UT_Info_WebInfo WHERE IsDeleted = 0");
           }
         public DataSet GetAllData(long empID, int pageIndex, int pageSize )
         {
-            return null;
+            return NDHelperWebControl.GetDataByPagerSP("SELECT * FROM UT_Info_WebInfo WHERE IsDeleted = 0", pageIndex, pageSize, "", "");
         }
 		public void Add(WebInfoEntity entity)
 		{
@@ -38,7 +39,12 @@ namespace BLL
 
 		public void Delete(Int64 [] ids)
 		{
-
+			foreach (long id in ids)
+			{
+				WebInfoEntity entity = new WebInfoEntity();
+				entity.InfoID = id;
+				Delete(entity);
+			}
 		}
 	}
 }
