@@ -54,4 +54,20 @@ Public Class ModuleTests
     Public Sub Sort_OrdersByTheSecondArrayAndKeepsTies()
         Assert.Equal(New Object() {"b", "a", "c"}, Sort(New Object() {"a", "b", "c"}, New Object() {2L, 1L, 2L}))
     End Sub
+
+    <Fact>
+    Public Sub RequestFields_AreNotSharedBetweenConcurrentRequests()
+        Dim both As New Barrier(2)
+        Dim seen(1) As Object
+        Dim request As ParameterizedThreadStart = Sub(n)
+                                                      sUsername = "user" & n
+                                                      both.SignalAndWait()
+                                                      seen(n) = sUsername
+                                                  End Sub
+        Dim other As New Thread(request)
+        other.Start(1)
+        request(0)
+        other.Join()
+        Assert.Equal(New Object() {"user0", "user1"}, seen)
+    End Sub
 End Class

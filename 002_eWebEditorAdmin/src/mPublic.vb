@@ -3,8 +3,8 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 
 Module mPublic
-    Public sAction, sPosition, aStyle, aToolbar, sUsername, sPassword
-    Private Server, Session, Application, Request, Response
+    <ThreadStatic()> Public sAction, sPosition, aStyle, aToolbar, sUsername, sPassword
+    <ThreadStatic()> Private Server, Session, Application, Request, Response
     Function InitAdmin(ByVal b_Logined As Boolean)
         Server = System.Web.HttpContext.Current.Server
         Session = System.Web.HttpContext.Current.Session
@@ -26,7 +26,8 @@ Module mPublic
         sPosition = "当前位置："
         Dim s_Config As String
         ' Every other helper in this module reads these fields, so InitAdmin has to run first on
-        ' each request.
+        ' each request. They are kept per thread, and a page runs on one thread, so requests at the
+        ' same time do not see each other's.
         s_Config = ReadFile("../aspx/config.aspx")
         aStyle = getConfigArray("Style", s_Config)
         aToolbar = getConfigArray("Toolbar", s_Config)
