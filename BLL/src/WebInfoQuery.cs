@@ -256,7 +256,7 @@ namespace BLL
             // The pager's second table holds the page rows with a Title column. It is cleaned,
             // removed and re-added, which leaves it as the last table of the DataSet. The other
             // tables keep their positions.
-            DataTable dt =  RepalceTitle(ds.Tables[1]);
+            DataTable dt =  ReplaceTitle(ds.Tables[1]);
             ds.Tables.RemoveAt(1);
             ds.Tables.Add(dt);
 
@@ -353,7 +353,7 @@ namespace BLL
             // Home-page block of at most top approved articles from one category.
             string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
-            return RepalceTitle(dt);
+            return ReplaceTitle(dt);
         }
 
         /// <summary>
@@ -451,7 +451,7 @@ namespace BLL
             sqlstr += " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dta = NDDBAccess.Fill(sqlstr);
 
-            return RepalceTitle(dta);
+            return ReplaceTitle(dta);
         }
         #endregion
 
@@ -470,7 +470,7 @@ namespace BLL
             string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " AND IsMiniature = " + IsMiniature + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
 
-            return RepalceTitle(dt);
+            return ReplaceTitle(dt);
         }
 
         /// <summary>
@@ -483,7 +483,7 @@ namespace BLL
             string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
 
-            return RepalceTitle(dt);
+            return ReplaceTitle(dt);
         }
 
         /// <summary>
@@ -532,7 +532,7 @@ namespace BLL
 
             // Same table swap as in GetInfo(long, int, int). After it, the page rows table sits
             // last in the DataSet.
-            DataTable dt = RepalceTitle(ds.Tables[1]);
+            DataTable dt = ReplaceTitle(ds.Tables[1]);
             ds.Tables.RemoveAt(1);
             ds.Tables.Add(dt);
 
@@ -589,7 +589,7 @@ namespace BLL
 
             DataTable dt = NDDBAccess.Fill(sqlstr);
 
-            return RepalceTitle(dt);
+            return ReplaceTitle(dt);
         }
 
         /// <summary>
@@ -597,7 +597,7 @@ namespace BLL
         /// </summary>
         /// <param name="dt">数据表</param>
         /// <returns>数据表</returns>
-        private DataTable RepalceTitle(DataTable dt)
+        private DataTable ReplaceTitle(DataTable dt)
         {
             // Strips line breaks from each row's Title in place and returns the same table. Casing
             // is first folded to "<br" for the three mixed-case spellings. Then every "<br>" and
