@@ -200,7 +200,7 @@ namespace BLL
         {
             // Public search over approved (Status 2) articles. It excludes the named category and
             // its children, whose ID list is placed inside NOT IN (...).
-            string sqlstr = "SELECT InfoID, Title, UT_Info_WebInfo.InfoSource,IsTop,ClickRate, UT_Info_WebInfo.PubDate, UT_Info_WebInfo.Publisher  FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID NOT IN (" + WebInfoCategoryQuery.GetCategoryAndChildID("会务动态") + ") ";
+            string sqlstr = "SELECT InfoID, Title, UT_Info_WebInfo.InfoSource,IsTop,ClickRate, UT_Info_WebInfo.PubDate, UT_Info_WebInfo.Publisher  FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID NOT IN (" + WebInfoCategoryQuery.GetCategoryAndChildID("会务动态") + ") ";
 
             if (!string.IsNullOrEmpty(Title))
             {
@@ -249,7 +249,7 @@ namespace BLL
         /// <returns></returns>
         public DataSet GetInfo(long InfoCategoryID, int PageIndex, int PageSize)
         {
-            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
             DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
 
@@ -275,7 +275,7 @@ namespace BLL
         /// <returns></returns>
         public DataSet GetInfoLink(long InfoCategoryID, int PageIndex, int PageSize)
         {
-            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
             DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
 
@@ -302,7 +302,7 @@ namespace BLL
             {
                 InfoCategoryIDS+=dt.Rows[i]["InfoCategoryID"].ToString()+",";
             }
-            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " ";
+            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " ";
             // With no children the IN clause is skipped, because "IN ()" is not valid SQL.
             if (InfoCategoryIDS != "")
             {
@@ -329,7 +329,7 @@ namespace BLL
         /// <returns></returns>
         public DataSet GetInfoLinkPic(int PageIndex, int PageSize)
         {
-            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC";
 
             DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
 
@@ -351,7 +351,7 @@ namespace BLL
         public DataTable GetInfoPublish(long InfoCategoryID, int top)
         {
             // Home-page block of at most top approved articles from one category.
-            string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return ReplaceTitle(dt);
         }
@@ -363,7 +363,7 @@ namespace BLL
         public DataTable GetPicNews()
         {
             // At most six approved articles that have a thumbnail.
-            string sqlstr = "SELECT top 6 InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC ";
+            string sqlstr = "SELECT top 6 InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC ";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return dt;
         }
@@ -375,7 +375,7 @@ namespace BLL
         public DataTable GetGDXW()
         {
             // Only approved articles flagged IsGun = 1. There is no row limit.
-            string sqlstr = "SELECT InfoID, Title FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND IsGun = 1 ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsGun = 1 ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return dt;
         }
@@ -386,7 +386,7 @@ namespace BLL
         /// <returns></returns>
         public DataTable GetGGL(long InfoCategoryID)
         {
-            string sqlstr = "SELECT InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return dt;
         }
@@ -399,7 +399,7 @@ namespace BLL
         {
             // The category is looked up by its display name. The query depends on that exact name
             // existing.
-            string sqlstr = "SELECT top 2 InfoID, Title,PubDate,ClickRate,NoteDescribe,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + WebInfoCategoryQuery.GetCategoryID("《苏州民营经济》") + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT top 2 InfoID, Title,PubDate,ClickRate,NoteDescribe,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + WebInfoCategoryQuery.GetCategoryID("《苏州民营经济》") + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return dt;
         }
@@ -412,7 +412,7 @@ namespace BLL
         {
             // The seven most recently published approved articles, without giving pinned ones
             // priority.
-            string sqlstr = "SELECT top 7 InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " ORDER BY PubDate DESC";
+            string sqlstr = "SELECT top 7 InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " ORDER BY PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             return dt;
         }
@@ -438,7 +438,7 @@ namespace BLL
             }
             // top is placed straight into "TOP n", so it must be a positive integer for the SQL to
             // parse.
-            string sqlstr = "SELECT TOP " + top + " InfoID, Title, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " ";
+            string sqlstr = "SELECT TOP " + top + " InfoID, Title, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " ";
             if (InfoCategoryIDS != "")
             {
                 InfoCategoryIDS = InfoCategoryIDS.Substring(0, InfoCategoryIDS.Length - 1);
@@ -467,7 +467,7 @@ namespace BLL
         public DataTable GetInfoPublish(long InfoCategoryID, int top, int IsMiniature)
         {
             // IsMiniature here is a required 0 or 1 match; -1 is not treated as "any".
-            string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " AND IsMiniature = " + IsMiniature + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT TOP " + top + " InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " AND IsMiniature = " + IsMiniature + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
 
             return ReplaceTitle(dt);
@@ -480,7 +480,7 @@ namespace BLL
         /// <returns>数据集</returns>
         public DataTable GetInfoPublish(long InfoCategoryID)
         {
-            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
 
             return ReplaceTitle(dt);
@@ -495,7 +495,7 @@ namespace BLL
         {
             // Counts only approved (Status 2), undeleted articles. COUNT(*) always returns one
             // row, so Rows[0] is present even for an empty category.
-            string sqlstr = "SELECT COUNT(*) FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ";
+            string sqlstr = "SELECT COUNT(*) FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             int SZ = NDConvert.ToInt32(dt.Rows[0][0].ToString());
             return SZ;
@@ -511,7 +511,7 @@ namespace BLL
             // Returns the ID of the first article as shown on the site. Rows[0] throws when the
             // category has no approved, undeleted article, so callers must check first, for
             // example with GetInfoPublishNum.
-            string sqlstr = "SELECT InfoID,IsTop,PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID,IsTop,PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
             long SZ = NDConvert.ToInt64(dt.Rows[0]["InfoID"].ToString());
             return SZ;
@@ -526,7 +526,7 @@ namespace BLL
         /// <returns>数据集</returns>
         public DataSet GetInfoPublishOfDataSet(long InfoCategoryID, int PageIndex, int PageSize)
         {
-            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate, IsTop FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate, IsTop FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
             DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
 
@@ -550,7 +550,7 @@ namespace BLL
         {
             // Finds the neighbour of InfoID in the category's display order (pinned first, then
             // newest). IsNext 1 means the following row; any other value means the preceding one.
-            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + 2 + " AND InfoCategoryID = " + InfoCategoryID + "  ORDER BY IsTop DESC, PubDate DESC";
+            string sqlstr = "SELECT InfoID, Title, MiniatureFileName, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + "  ORDER BY IsTop DESC, PubDate DESC";
             DataTable dtr1 = NDDBAccess.Fill(sqlstr);
 
             // If InfoID is not in the list, SZ stays 0. "Next" then yields the second row and
