@@ -79,7 +79,7 @@ namespace BLL
 
             sqlstr = sqlstr + " ORDER BY UT_Info_WebInfo.AddDate DESC";
 
-            return NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         #endregion
@@ -130,7 +130,7 @@ namespace BLL
 
             sqlstr = sqlstr + " ORDER BY UT_Info_WebInfo.AddDate DESC";
 
-            return NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         #endregion
@@ -177,7 +177,7 @@ namespace BLL
             // returned ones. Within each group the newest come first.
             sqlstr = sqlstr + " ORDER BY UT_Info_WebInfo.Status, UT_Info_WebInfo.AddDate DESC";
 
-            return NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         #endregion
@@ -233,7 +233,7 @@ namespace BLL
             // the same order, so the previous/next lookup matches what readers see.
             sqlstr = sqlstr + " ORDER BY IsTop DESC, PubDate DESC";
 
-            return NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         #endregion
@@ -251,7 +251,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, IsTop, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
 
             // The pager's second table holds the page rows with a Title column. It is cleaned,
             // removed and re-added, which leaves it as the last table of the DataSet. The other
@@ -277,7 +277,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
 
             return ds;
         }
@@ -316,7 +316,7 @@ namespace BLL
 
             sqlstr += " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
 
             return ds;
         }
@@ -331,7 +331,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
 
             return ds;
         }
@@ -528,7 +528,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, MiniatureFileName, InfoContent, PubDate, IsTop FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr.ToString(), PageIndex, PageSize, "", "");
+            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
 
             // Same table swap as in GetInfo(long, int, int). After it, the page rows table sits
             // last in the DataSet.
