@@ -18,9 +18,7 @@ namespace BLL
             // Returns one MenuID column, with one row per granted menu; a group with no rights
             // gives an empty table.
             string strQuery = string.Concat("SELECT MenuID FROM UT_SYS_GroupRight ", "WHERE GroupID=", GroupID);
-            DataTable dt = NDDBAccess.Fill(strQuery);
-
-            return dt;
+            return NDDBAccess.Fill(strQuery);
         }
 
         /// <summary>

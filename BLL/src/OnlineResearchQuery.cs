@@ -18,8 +18,7 @@ namespace BLL
             // Leaves out soft-deleted rows and adds display text: IsIndexName is '是' for IsIndex 0
             // (home page) and '否' for 1.
             string strQuery = @"SELECT *,CASE Status WHEN 1 THEN '在线' WHEN '2' THEN '关闭' END AS StatusName,CASE IsIndex WHEN 0 THEN '是' WHEN 1 THEN '否' END AS IsIndexName FROM UT_Info_OnlineResearch WHERE IsDeleted = 0";
-            DataTable dt = NDDBAccess.Fill(strQuery);
-            return dt;
+            return NDDBAccess.Fill(strQuery);
         }
 
         /// <summary>
@@ -49,8 +48,7 @@ namespace BLL
         public DataTable GetOnlineResearch()
         {
             string strQuery = @"SELECT * FROM UT_Info_OnlineResearch WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.ResearchStatus.Online;
-            DataTable dt = NDDBAccess.Fill(strQuery);
-            return dt;
+            return NDDBAccess.Fill(strQuery);
         }
 
         /// <summary>
@@ -63,8 +61,7 @@ namespace BLL
             string strQuery = @"SELECT * FROM UT_Info_OnlineResearch WHERE IsDeleted = 0 AND IsIndex = " + (int)CommonEnum.IsIndexShow.Index + " AND Status = " + (int)CommonEnum.ResearchStatus.Online + @"";
 
 
-            DataTable dt = NDDBAccess.Fill(strQuery);
-            return dt;
+            return NDDBAccess.Fill(strQuery);
         }
 
         /// <summary>

@@ -277,9 +277,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
-
-            return ds;
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         /// <summary>
@@ -316,9 +314,7 @@ namespace BLL
 
             sqlstr += " ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
-
-            return ds;
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         /// <summary>
@@ -331,9 +327,7 @@ namespace BLL
         {
             string sqlstr = "SELECT InfoID, Title, IsTop, PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC";
 
-            DataSet ds = NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
-
-            return ds;
+            return NDHelperWebControl.GetDataByPagerSP(sqlstr, PageIndex, PageSize, "", "");
         }
 
         #endregion
@@ -364,8 +358,7 @@ namespace BLL
         {
             // At most six approved articles that have a thumbnail.
             string sqlstr = "SELECT top 6 InfoID, Title, MiniatureFileName, InfoIntroduce, InfoContent, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsMiniature = 1 ORDER BY IsTop DESC, PubDate DESC ";
-            DataTable dt = NDDBAccess.Fill(sqlstr);
-            return dt;
+            return NDDBAccess.Fill(sqlstr);
         }
 
         /// <summary>
@@ -376,8 +369,7 @@ namespace BLL
         {
             // Only approved articles flagged IsGun = 1. There is no row limit.
             string sqlstr = "SELECT InfoID, Title FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND IsGun = 1 ORDER BY IsTop DESC, PubDate DESC";
-            DataTable dt = NDDBAccess.Fill(sqlstr);
-            return dt;
+            return NDDBAccess.Fill(sqlstr);
         }
 
         /// <summary>
@@ -387,8 +379,7 @@ namespace BLL
         public DataTable GetGGL(long InfoCategoryID)
         {
             string sqlstr = "SELECT InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
-            DataTable dt = NDDBAccess.Fill(sqlstr);
-            return dt;
+            return NDDBAccess.Fill(sqlstr);
         }
 
         /// <summary>
@@ -400,8 +391,7 @@ namespace BLL
             // The category is looked up by its display name. The query depends on that exact name
             // existing.
             string sqlstr = "SELECT top 2 InfoID, Title,PubDate,ClickRate,NoteDescribe,MiniatureFileName FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + WebInfoCategoryQuery.GetCategoryID("《苏州民营经济》") + " ORDER BY IsTop DESC, PubDate DESC";
-            DataTable dt = NDDBAccess.Fill(sqlstr);
-            return dt;
+            return NDDBAccess.Fill(sqlstr);
         }
 
         /// <summary>
@@ -413,8 +403,7 @@ namespace BLL
             // The seven most recently published approved articles, without giving pinned ones
             // priority.
             string sqlstr = "SELECT top 7 InfoID, Title,PubDate,ClickRate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " ORDER BY PubDate DESC";
-            DataTable dt = NDDBAccess.Fill(sqlstr);
-            return dt;
+            return NDDBAccess.Fill(sqlstr);
         }
 
         /// <summary>
@@ -497,8 +486,7 @@ namespace BLL
             // row, so Rows[0] is present even for an empty category.
             string sqlstr = "SELECT COUNT(*) FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ";
             DataTable dt = NDDBAccess.Fill(sqlstr);
-            int SZ = NDConvert.ToInt32(dt.Rows[0][0].ToString());
-            return SZ;
+            return NDConvert.ToInt32(dt.Rows[0][0].ToString());
         }
 
         /// <summary>
@@ -513,8 +501,7 @@ namespace BLL
             // example with GetInfoPublishNum.
             string sqlstr = "SELECT InfoID,IsTop,PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + " ORDER BY IsTop DESC, PubDate DESC";
             DataTable dt = NDDBAccess.Fill(sqlstr);
-            long SZ = NDConvert.ToInt64(dt.Rows[0]["InfoID"].ToString());
-            return SZ;
+            return NDConvert.ToInt64(dt.Rows[0]["InfoID"].ToString());
         }
 
         /// <summary>
