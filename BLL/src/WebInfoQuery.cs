@@ -540,34 +540,34 @@ namespace BLL
             string sqlstr = "SELECT InfoID, Title, MiniatureFileName, PubDate FROM UT_Info_WebInfo WHERE IsDeleted = 0 AND Status = " + (int)CommonEnum.InfoStatus.Publish + " AND InfoCategoryID = " + InfoCategoryID + "  ORDER BY IsTop DESC, PubDate DESC";
             DataTable dtr1 = NDDBAccess.Fill(sqlstr);
 
-            // If InfoID is not in the list, SZ stays 0. "Next" then yields the second row and
+            // If InfoID is not in the list, index stays 0. "Next" then yields the second row and
             // "previous" yields no neighbour.
-            int SZ = 0;
+            int index = 0;
             for (int i = 0; i < dtr1.Rows.Count; i++)
             {
                 long currentID = NDConvert.ToInt64(dtr1.Rows[i]["InfoID"].ToString());
                 if (currentID == InfoID)
                 {
-                    SZ = i;
+                    index = i;
                     break;
                 }
             }
 
             if (IsNext == 1)
             {
-                SZ = SZ + 1;
+                index = index + 1;
             }
             else
             {
-                SZ = SZ - 1;
+                index = index - 1;
             }
 
             // Past either end of the list the lookup falls back to InfoID 0, so the result is
             // whatever row has that ID.
             long InfoidIndex = 0;
-            if (SZ >= 0 && SZ < dtr1.Rows.Count)
+            if (index >= 0 && index < dtr1.Rows.Count)
             {
-                InfoidIndex = NDConvert.ToInt64(dtr1.Rows[SZ]["InfoID"].ToString());
+                InfoidIndex = NDConvert.ToInt64(dtr1.Rows[index]["InfoID"].ToString());
             }
 
             // This second query has no IsDeleted or Status filter. The ID it uses always comes
