@@ -153,7 +153,6 @@ Module mPublic
                         For j = 0 To UBound(a_T)
                             ' The order field must be numeric, or CLng throws.
                             a_T(j) = CLng(a_T(j))
-                            a_Sort(j) = CLng(a_Sort(j))
                         Next
                         a_Sort = Sort(a_Sort, a_T)
                         For j = 0 To UBound(a_Sort)
@@ -193,7 +192,7 @@ Module mPublic
     ''' entries with equal order in their original sequence.
     ''' </summary>
     Function Sort(aryValue, aryOrder)
-        Dim bMove, x, k, temp
+        Dim bMove, k, temp
         bMove = True
         Do While bMove <> False
             bMove = False
@@ -203,13 +202,11 @@ Module mPublic
                 End If
                 If aryOrder(k) > aryOrder(k + 1) Then
                     temp = aryOrder(k)
-                    x = aryOrder(k + 1)
-                    aryOrder(k) = x
+                    aryOrder(k) = aryOrder(k + 1)
                     aryOrder(k + 1) = temp
 
                     temp = aryValue(k)
-                    x = aryValue(k + 1)
-                    aryValue(k) = x
+                    aryValue(k) = aryValue(k + 1)
                     aryValue(k + 1) = temp
                     bMove = True
                 End If
