@@ -248,7 +248,7 @@ Module mPublic
         Dim s_Result As String
         s_Result = ""
         For Each m In mc
-            s_Result = m.Groups(1).Value.ToString
+            s_Result = m.Groups(1).Value
         Next
         getConfigString = s_Result
     End Function
@@ -266,7 +266,7 @@ Module mPublic
         For Each m In mc
             i = i + 1
             ReDim Preserve s_Result(i)
-            s_Result(i) = m.Groups(1).Value.ToString
+            s_Result(i) = m.Groups(1).Value
         Next
         getConfigArray = s_Result
     End Function
