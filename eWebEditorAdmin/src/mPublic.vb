@@ -112,7 +112,7 @@ Module mPublic
     ''' style, toolbars are written in order of their fourth field.
     ''' </summary>
     Sub WriteConfig()
-        Dim s_Config, s_Style, s_Toolbar, s_Style_Name
+        Dim s_Config, s_Style, s_Toolbar, i_Style
         Dim a_Style, a_Toolbar, a_Sort, i_Toolbar, a_T, i, j, a_TValue
         s_Config = ""
         s_Config = s_Config & "<%@ Page Language=" & Chr(34) & "vb" & Chr(34) & "%>" & vbCrLf
@@ -120,7 +120,7 @@ Module mPublic
         s_Config = s_Config & "'Username = " & Chr(34) & ConfigValue(sUsername) & Chr(34) & vbCrLf
         s_Config = s_Config & "'Password = " & Chr(34) & ConfigValue(sPassword) & Chr(34) & vbCrLf
         s_Config = s_Config & vbCrLf
-        s_Style_Name = 0
+        i_Style = 0
         s_Style = ""
         i_Toolbar = 0
         s_Toolbar = ""
@@ -129,7 +129,7 @@ Module mPublic
             If aStyle(i) <> "" Then
                 a_Style = Split(aStyle(i), "|||")
                 If a_Style(0) <> "" Then
-                    s_Style_Name = s_Style_Name + 1
+                    i_Style = i_Style + 1
                     s_Style = s_Style & "'Style = " & Chr(34) & ConfigValue(aStyle(i)) & Chr(34) & vbCrLf
                     s_KeyList = ""
                     s_Key = ""
@@ -158,7 +158,7 @@ Module mPublic
                         For j = 0 To UBound(a_Sort)
                             i_Toolbar = i_Toolbar + 1
                             a_Toolbar = Split(aToolbar(a_Sort(j)), "|||")
-                            a_TValue = s_Style_Name & "|||" & a_Toolbar(1) & "|||" & a_Toolbar(2) & "|||" & a_Toolbar(3)
+                            a_TValue = i_Style & "|||" & a_Toolbar(1) & "|||" & a_Toolbar(2) & "|||" & a_Toolbar(3)
                             s_Toolbar = s_Toolbar & "'Toolbar = " & Chr(34) & ConfigValue(a_TValue) & Chr(34) & vbCrLf
                         Next
                     End If
